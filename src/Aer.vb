@@ -45,12 +45,20 @@ Public NotInheritable Class Aer
     ''' </summary>
     Public Sub AppStart()
       mlStartTime = Environment.TickCount
+      DoLoad()
       Dim lncTimesRun As Integer = Me.TimesRun
       lncTimesRun += 1
       Me.TimesRun = lncTimesRun
     End Sub
     Public Sub AppFinish()
       doSave()
+    End Sub
+    Public Sub DoLoad()
+      Try
+        Me.TimesRun = CInt(UserSettings.CurrentInstance.DoGet("runs", "0"))
+        mtTotalTimeAll = TimeSpan.FromSeconds(CDbl(UserSettings.CurrentInstance.DoGet("tr", "0")))
+      Catch When Not Debugger.IsAttached
+      End Try
     End Sub
     Public Sub DoSave()
       Try

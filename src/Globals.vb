@@ -172,7 +172,7 @@ Public NotInheritable Class BrowserServices
 
             request = WebRequest.Create(url)
             Using response As WebResponse = request.GetResponse()
-                format = request.ContentType
+                format = response.ContentType
 
                 If format.IndexOf("/") <> 0 Then
                     Dim sa() As String
@@ -258,7 +258,7 @@ Public NotInheritable Class BrowserServices
             he = System.Net.Dns.GetHostEntry("www.google.com")
         Catch
         End Try
-        Return (he Is Nothing)
+        Return (he IsNot Nothing)
     End Function
     ''' <summary>
     ''' The caller owns the returned reader and must close it to release the response.
