@@ -123,7 +123,7 @@ Public Class GlobalsTests
         Dim inner = Directory.CreateDirectory(Path.Combine(folder, "inner")).FullName
         MakeFile(folder, "a.htm")
         MakeFile(inner, "b.gif")
-        Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders", "Cache", folder)
+        Registry.SetValue(ShellFolders, "Cache", folder)
         BrowserServices.DoCleanupTemporaryFiles()
         Assert.Empty(Directory.GetFiles(folder, "*", SearchOption.AllDirectories))
         Assert.True(Directory.Exists(inner))

@@ -11,6 +11,8 @@ Imports System.Threading
 ''' dialogs that a click opens.
 ''' </summary>
 Module UI
+    ''' <summary>The registry key whose "Cache" value names Temporary Internet Files.</summary>
+    Public Const ShellFolders As String = "HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders"
     ''' <summary>Title and text of each dialog answered, in order.</summary>
     Public ReadOnly Answered As New List(Of String)
     Private ReadOnly moAnswers As New Queue(Of String())

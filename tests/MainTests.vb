@@ -1,8 +1,6 @@
 Imports Microsoft.Win32
 
 Public Class MainTests
-    Private Const ShellFolders As String = "HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders"
-
     <Fact>
     Sub StartAndExitKeepsRunStatistics()
         UserSettings.CurrentInstance.DoReset()
