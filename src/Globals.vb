@@ -56,8 +56,10 @@ Public NotInheritable Class UserSettings
         ' SetValue runs.
         rk = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\SelteNor\PPCFinder")
         If rk Is Nothing Then
-            Do Until Not Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\SelteNor\PPCFinder") Is Nothing
+            Do Until Not rk Is Nothing
+                rk = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\SelteNor\PPCFinder")
             Loop
+            rk.Close()
         Else
             rk.Close()
         End If
@@ -114,7 +116,7 @@ Public NotInheritable Class SoftwareMaintenance
             onlineVer = New Version(root.InnerText)
             currentVer = New Version(mGetVersionString)
 
-            If Not onlineVer.Equals(currentVer) Then
+            If onlineVer > currentVer Then
                 Return True
             End If
         Catch ex As Exception
@@ -237,8 +239,6 @@ Public NotInheritable Class BrowserServices
         Dim sr As StreamReader
         Dim tr As XmlTextReader
         sr = DoGetStreamReader(url, username, password)
-        tr = New XmlTextReader(sr)
-        tr.XmlResolver = Nothing
         Dim chars(0) As Char
         Dim s As String
         Dim i As Integer
@@ -250,6 +250,15 @@ Public NotInheritable Class BrowserServices
             If s.EndsWith(vbCrLf) Then Exit Do
             i = sr.Read(chars, 0, 1)
         Loop
+        ' The reader is made only now, as it fills its buffer from sr at once. Text read above that
+        ' is not a declaration goes back in front of the rest.
+        If s.StartsWith("<?xml") Then
+            tr = New XmlTextReader(sr)
+        Else
+            tr = New XmlTextReader(New StringReader(s & sr.ReadToEnd))
+            sr.Close()
+        End If
+        tr.XmlResolver = Nothing
         Return tr
     End Function
     Public Shared Function CanAccessTheInternet() As Boolean
@@ -291,8 +300,8 @@ Public NotInheritable Class BrowserServices
     ''' Returns "" on any failure, which looks the same as an empty body.
     ''' </summary>
     Public Shared Function DoGetFile(ByVal url As String) As String
-        Dim myWebResponse As WebResponse
-        Dim myStreamReader As StreamReader
+        Dim myWebResponse As WebResponse = Nothing
+        Dim myStreamReader As StreamReader = Nothing
         Dim htmlBody As String = ""
 
         Try
@@ -307,6 +316,9 @@ Public NotInheritable Class BrowserServices
             myWebResponse = Nothing
             myWebRequest = Nothing
         Catch ex As Exception
+        Finally
+            If myStreamReader IsNot Nothing Then myStreamReader.Close()
+            If myWebResponse IsNot Nothing Then myWebResponse.Close()
         End Try
         Return htmlBody
     End Function
@@ -399,8 +411,11 @@ Public NotInheritable Class BrowserServices
         If returnData Is Nothing Then Return
         Dim fs As FileStream
         fs = File.Create(filename)
-        fs.Write(returnData, 0, returnData.Length)
-        fs.Close()
+        Try
+            fs.Write(returnData, 0, returnData.Length)
+        Finally
+            fs.Close()
+        End Try
         fs = Nothing
 
 

@@ -146,7 +146,7 @@ Public Class Main
     If (lstFiles.Items.Count = 0) Then
       mStatus("No files found")
     Else
-      Dim iSize As Integer
+      Dim iSize As Long
       For Each oItem As mListItem In lstFiles.Items
         iSize += oItem.FileSize
       Next
@@ -167,10 +167,14 @@ Public Class Main
       If miRecurseDepth < 3 Then Status("Searching " + folder)
       Dim file As String
       For Each file In System.IO.Directory.GetFiles(folder)
-        If mbDoesFileMatchCriteria(file) Then
-          ' The ListView is only touched on the UI thread. Invoke waits until the item is added.
-          Invoke(New mReportFileDelegate(AddressOf mReportFile), New Object() {file})
-        End If
+        ' A file that cannot be checked, such as a locked one, is skipped and the search goes on.
+        Try
+          If mbDoesFileMatchCriteria(file) Then
+            ' The ListView is only touched on the UI thread. Invoke waits until the item is added.
+            Invoke(New mReportFileDelegate(AddressOf mReportFile), New Object() {file})
+          End If
+        Catch
+        End Try
       Next
       Dim fluff As String
       For Each fluff In System.IO.Directory.GetDirectories(folder)
@@ -211,18 +215,21 @@ Public Class Main
     If msContains <> "" Then
       Dim bIsMatch As Boolean = False
       Dim oFileStream As FileStream = File.OpenRead(filename)
-      ' The buffer is the larger of 9000 bytes and the file length, so the whole file is searched.
-      ' Bytes past the end of a shorter file stay zero.
-      Dim iBytesToRead As Integer = 9000
-      If iBytesToRead < oFileStream.Length Then iBytesToRead = CInt(oFileStream.Length)
-      Dim abResults() As Byte = New Byte(iBytesToRead) {}
-      oFileStream.Read(abResults, 0, iBytesToRead)
-      oFileStream.Flush()
-      Dim oEncoding As ASCIIEncoding = New ASCIIEncoding
-      ' Non-ASCII bytes decode as "?", and the IndexOf match is case-sensitive.
-      Dim sAttempt As String = oEncoding.GetString(abResults, 0, iBytesToRead)
-      If sAttempt.IndexOf(msContains) <> -1 Then bIsMatch = True
-      oFileStream.Close()
+      Try
+        ' The buffer is the larger of 9000 bytes and the file length, so the whole file is searched.
+        ' Bytes past the end of a shorter file stay zero.
+        Dim iBytesToRead As Integer = 9000
+        If iBytesToRead < oFileStream.Length Then iBytesToRead = CInt(oFileStream.Length)
+        Dim abResults() As Byte = New Byte(iBytesToRead) {}
+        oFileStream.Read(abResults, 0, iBytesToRead)
+        oFileStream.Flush()
+        Dim oEncoding As ASCIIEncoding = New ASCIIEncoding
+        ' Non-ASCII bytes decode as "?", and the IndexOf match is case-sensitive.
+        Dim sAttempt As String = oEncoding.GetString(abResults, 0, iBytesToRead)
+        If sAttempt.IndexOf(msContains) <> -1 Then bIsMatch = True
+      Finally
+        oFileStream.Close()
+      End Try
       oFileStream = Nothing
       If Not bIsMatch Then Return False
     End If
@@ -251,7 +258,7 @@ Public Class Main
     Me.Close()
   End Sub
 
-  Public Shared Function GetFileSize(ByVal filename As String) As Integer
+  Public Shared Function GetFileSize(ByVal filename As String) As Long
     Try
       Dim oFileInfo As FileInfo = New FileInfo(filename)
       Return oFileInfo.Length
@@ -259,7 +266,7 @@ Public Class Main
       Return 0
     End Try
    End Function
-   Public Shared Function GetFileSizeDescr(ByVal fileSize As Integer) As String
+   Public Shared Function GetFileSizeDescr(ByVal fileSize As Long) As String
     ' For example, 3145728 gives "3M", 1536 gives "1.5k", 500 gives "0.5k" and 300 gives "300b".
     If fileSize > 2 ^ 20 Then
       Return Math.Round(fileSize / (2 ^ 20), 1).ToString + "M"
@@ -374,7 +381,7 @@ Public Class Main
 
   Private Class mListItem
     Inherits ListViewItem
-    Dim miFileSize As Integer = 0
+    Dim miFileSize As Long = 0
     Public FullFilename As String
     Public Sub New(ByVal filename As String)
       MyBase.New()
@@ -390,7 +397,7 @@ Public Class Main
       Return GetFileSizeDescr(FileSize)
     End Function
 
-    Public Function FileSize() As Integer
+    Public Function FileSize() As Long
       Return miFileSize
     End Function
     Public Function DateDescr() As String

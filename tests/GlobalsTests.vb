@@ -67,12 +67,15 @@ Public Class GlobalsTests
             Using reader = BrowserServices.DoGetStreamReader(server.Url, "", "")
                 Assert.Equal(server.Body, reader.ReadToEnd())
             End Using
-            Dim local = MakeFile(NewFolder(), "a.xml", server.Body)
-            For Each url In {server.Url, local}
-                Dim xml = BrowserServices.DoGetXmlReader(url, "", "")
-                xml.MoveToContent()
-                Assert.Equal("x", xml.ReadElementString("a"))
-                xml.Close()
+            Dim comment = "<!--" & "".PadRight(9000) & "-->"
+            For Each body In {server.Body & comment, "<a>x</a>" & vbCrLf & comment}
+                server.Body = body
+                For Each url In {server.Url, MakeFile(NewFolder(), "a.xml", body)}
+                    Dim xml = BrowserServices.DoGetXmlReader(url, "", "")
+                    xml.MoveToContent()
+                    Assert.Equal("x", xml.ReadElementString("a"))
+                    xml.Close()
+                Next
             Next
             Assert.Equal("", BrowserServices.DoGetFile("file:///no/such/file"))
             Assert.Null(BrowserServices.DoGetFileBytes("file:///no/such/file"))

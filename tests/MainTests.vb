@@ -36,6 +36,15 @@ Public Class MainTests
             Assert.Equal("2k", item.SubItems(2).Text)
             Assert.Empty(Search(f, folder, "nothing"))
             Assert.Equal("No files found", f.lblStatus.Text)
+            Dim big = NewFolder()
+            For Each name In {"big1", "big2"}
+                Using s = File.Create(Path.Combine(big, name))
+                    s.SetLength(1280L << 20)
+                End Using
+            Next
+            Search(f, big)
+            Directory.Delete(big, True)
+            Assert.Equal("2 files.  Total 2560M", f.lblStatus.Text)
         End Using
     End Sub
 
@@ -101,9 +110,11 @@ Public Class MainTests
         MakeFile(folder, "a.txt", "a Needle here")
         MakeFile(folder, "b.txt", "a needle here")
         MakeFile(folder, "c.txt", "".PadRight(12000) & "Needle")
-        Using f = Shown()
+        MakeFile(Directory.CreateDirectory(Path.Combine(folder, "sub")).FullName, "d.txt", "Needle")
+        Dim locked = MakeFile(folder, "locked.txt", "Needle")
+        Using f = Shown(), lock As New FileStream(locked, FileMode.Open, FileAccess.Read, FileShare.None)
             f.cboContains.Text = "Needle"
-            Assert.Equal({"a.txt", "c.txt"}, Search(f, folder))
+            Assert.Equal({"a.txt", "c.txt", "d.txt"}, Search(f, folder))
         End Using
     End Sub
 
