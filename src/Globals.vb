@@ -59,10 +59,8 @@ Public NotInheritable Class UserSettings
             Do Until Not rk Is Nothing
                 rk = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\SelteNor\PPCFinder")
             Loop
-            rk.Close()
-        Else
-            rk.Close()
         End If
+        rk.Close()
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\SelteNor\PPCFinder", paramName, value)
     End Sub
 
