@@ -25,10 +25,10 @@ Public NotInheritable Class Aer
         ' TickCount counts milliseconds, so a start of 1000 and a current value of 61000 gives
         ' 60000 ms, which is one minute.
         Dim liTicksNow As Long = Environment.TickCount
-        Dim lsDiffMilliSeconds As Long = liTicksNow - mlStartTime
+        Dim liDiffMilliSeconds As Long = liTicksNow - mlStartTime
 
         Dim ltsCurrentLength As TimeSpan
-        ltsCurrentLength = TimeSpan.FromMilliseconds(lsDiffMilliSeconds)
+        ltsCurrentLength = TimeSpan.FromMilliseconds(liDiffMilliSeconds)
         Return ltsCurrentLength
       End Get
     End Property
@@ -167,9 +167,9 @@ Public NotInheritable Class Aer
 
     ' Time since the program started running
     Dim lxmlRun As XmlNode = lxmlRoot.AppendChild(lxml.CreateElement("run"))
-    Dim lxmlReports As XmlAttribute = lxmlRun.Attributes.Append(lxml.CreateAttribute("trun"))
-    lxmlReports.Value = moStat.TimesRun.ToString
-    lxmlReports = Nothing
+    Dim lxmlTimesRun As XmlAttribute = lxmlRun.Attributes.Append(lxml.CreateAttribute("trun"))
+    lxmlTimesRun.Value = moStat.TimesRun.ToString
+    lxmlTimesRun = Nothing
     Dim lxmlCurrentRun As XmlAttribute = lxmlRun.Attributes.Append(lxml.CreateAttribute("time"))
     lxmlCurrentRun.Value = mFormatTimespan(moStat.TotalTimeCurrent)
     lxmlCurrentRun = Nothing

@@ -142,17 +142,17 @@ Public NotInheritable Class BrowserServices
     ''' silently, but errors from listing a folder are not caught.
     ''' </summary>
     Private Shared Sub mDeleteDir(ByVal folderName As String)
-        Dim fileName, filename2(), folderName2() As String
-        filename2 = System.IO.Directory.GetFiles(folderName)
-        For Each fileName In filename2
+        Dim fileName, fileNames(), subFolderName, subFolderNames() As String
+        fileNames = System.IO.Directory.GetFiles(folderName)
+        For Each fileName In fileNames
             Try
                 IO.File.Delete(fileName)
             Catch ex As Exception
             End Try
         Next
-        folderName2 = IO.Directory.GetDirectories(folderName)
-        For Each fileName In folderName2
-            mDeleteDir(fileName)
+        subFolderNames = IO.Directory.GetDirectories(folderName)
+        For Each subFolderName In subFolderNames
+            mDeleteDir(subFolderName)
         Next
     End Sub
     Public Shared Function TemporaryInternetFiles() As String
@@ -273,9 +273,9 @@ Public NotInheritable Class BrowserServices
     Public Shared Function DoGetStreamReader(ByVal url As String, ByVal username As String, ByVal password As String) As System.IO.StreamReader
         Dim response As WebResponse
         Dim request As WebRequest
-        Dim b As Boolean = False
+        Dim sendCredentials As Boolean = False
         ' Nothing = "" is True in VB, so a Nothing username also sends no credentials.
-        If Not (username = "") Then b = True
+        If Not (username = "") Then sendCredentials = True
 
         Try
             request = Net.WebRequest.Create(url)
@@ -288,7 +288,7 @@ Public NotInheritable Class BrowserServices
                 Throw ex
             End Try
         End Try
-        If b = True Then
+        If sendCredentials = True Then
             request.Credentials = New System.Net.NetworkCredential(username, password)
         End If
         response = request.GetResponse()
@@ -332,13 +332,13 @@ Public NotInheritable Class BrowserServices
 
 
         'extract the filename and extension from the given url
-        Dim filename, fileext, fownd As String
+        Dim filename, fileext, suggestedFilename As String
         Dim originalUrl As String
         Try
             originalUrl = url
             ''---determine if the url is an asp.net page..
             fileext = mGetExt(url)
-            fownd = GetFilenameFromUrl(url, False)
+            suggestedFilename = GetFilenameFromUrl(url, False)
 
             ' Script pages are saved as html. The IndexOf test also matches extensions that
             ' contain "php", such as "php5".
@@ -351,7 +351,7 @@ Public NotInheritable Class BrowserServices
 
 
             Dim sfd As New System.Windows.Forms.SaveFileDialog
-            sfd.FileName = fownd
+            sfd.FileName = suggestedFilename
             ' For "pdf" the first filter entry is "pdf|*.pdf", so the detected extension is
             ' offered first.
             sfd.Filter = fileext & "|*." & fileext & "|Program (*.Exe)|*.Exe|Pdf (*.Pdf)|*.pdf|Any Name|*.*"

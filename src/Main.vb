@@ -176,9 +176,9 @@ Public Class Main
         Catch
         End Try
       Next
-      Dim fluff As String
-      For Each fluff In System.IO.Directory.GetDirectories(folder)
-        mFindFiles(fluff)
+      Dim subFolder As String
+      For Each subFolder In System.IO.Directory.GetDirectories(folder)
+        mFindFiles(subFolder)
       Next
     Catch
     Finally
@@ -346,7 +346,7 @@ Public Class Main
     End If
   End Sub
 
-  Private Function msGetCurrentlySelectedItem() As mListItem
+  Private Function mGetCurrentlySelectedItem() As mListItem
     If lstFiles.SelectedIndices.Count > 0 Then
       Return CType(lstFiles.Items(lstFiles.SelectedIndices(0)), mListItem)
     End If
@@ -363,13 +363,13 @@ Public Class Main
   End Sub
 
   Private Sub mnuProperties_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuProperties.Click
-    Dim oProp As mListItem = msGetCurrentlySelectedItem()
+    Dim oProp As mListItem = mGetCurrentlySelectedItem()
     If oProp Is Nothing Then Exit Sub
     MsgBox(oProp.ToString, MsgBoxStyle.Information, "Properties")
   End Sub
 
   Private Sub mnuOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOpen.Click
-    Dim oProp As mListItem = msGetCurrentlySelectedItem()
+    Dim oProp As mListItem = mGetCurrentlySelectedItem()
     If oProp Is Nothing Then Exit Sub
 
     Dim pi As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo()

@@ -3,8 +3,8 @@ Module Startup
         ' AppStart runs before the window is created.
         Aer.AppStart()
         Try
-            Dim xx As New Main
-            Application.Run(xx)
+            Dim mainForm As New Main
+            Application.Run(mainForm)
         Catch ex As Exception
             Aer.ReportEx(ex)
         Finally
