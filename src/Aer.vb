@@ -27,9 +27,7 @@ Public NotInheritable Class Aer
         Dim liTicksNow As Long = Environment.TickCount
         Dim liDiffMilliSeconds As Long = liTicksNow - mlStartTime
 
-        Dim ltsCurrentLength As TimeSpan
-        ltsCurrentLength = TimeSpan.FromMilliseconds(liDiffMilliSeconds)
-        Return ltsCurrentLength
+        Return TimeSpan.FromMilliseconds(liDiffMilliSeconds)
       End Get
     End Property
     Public mtTotalTimeAll As TimeSpan
@@ -46,9 +44,7 @@ Public NotInheritable Class Aer
     Public Sub AppStart()
       mlStartTime = Environment.TickCount
       DoLoad()
-      Dim lncTimesRun As Integer = Me.TimesRun
-      lncTimesRun += 1
-      Me.TimesRun = lncTimesRun
+      Me.TimesRun += 1
     End Sub
     Public Sub AppFinish()
       doSave()
@@ -116,7 +112,7 @@ Public NotInheritable Class Aer
     lxmlVerAttr.Value = SoftwareMaintenance.DoGetVersionTitle()
     lxmlVerAttr = Nothing
     Dim lxmlAssembly As XmlAttribute = lxmlApp.Attributes.Append(lxml.CreateAttribute("exasm"))
-    lxmlAssembly.Value = Assembly.GetExecutingAssembly.FullName.ToString
+    lxmlAssembly.Value = Assembly.GetExecutingAssembly.FullName
     lxmlAssembly = Nothing
     ' This is outside any Try, so a failure here aborts the whole report. Both callers then catch
     ' it, and nothing is saved.
@@ -221,8 +217,7 @@ Public NotInheritable Class Aer
     Dim lnHours As Integer = timespan.Hours
     Dim lnMinutes As Integer = timespan.Minutes
     Dim lnSeconds As Integer = timespan.Seconds
-    Dim lsTimeSinceRunStart As String = lnDays & "d " & lnHours & "h " & lnMinutes & "m " & lnSeconds & "s"
-    Return lsTimeSinceRunStart
+    Return lnDays & "d " & lnHours & "h " & lnMinutes & "m " & lnSeconds & "s"
   End Function
   Private Shared Function mGetFiles(ByVal folderName As String) As String()
     Dim larReturn As New List(Of String)

@@ -44,7 +44,7 @@ Public NotInheritable Class UserSettings
         Dim value As String
         ' GetValue returns the default when the value is missing, but Nothing when the whole
         ' key is missing. The check below covers that second case.
-        value = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\SelteNor\PPCFinder", paramName, CType(defaultValue, String))
+        value = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\SelteNor\PPCFinder", paramName, defaultValue)
         If value Is Nothing Then
             value = defaultValue
         End If
@@ -343,7 +343,7 @@ Public NotInheritable Class BrowserServices
             ' Script pages are saved as html. The IndexOf test also matches extensions that
             ' contain "php", such as "php5".
             If fileext = "aspx" OrElse fileext = "asp" OrElse (fileext.IndexOf("php") <> -1) Then
-                'Note: asp.netyyy may contain a. in the page parmaeters
+                'Note: an asp.net url may contain a . in the page parameters
                 fileext = "html"
             End If
 
@@ -393,8 +393,7 @@ Public NotInheritable Class BrowserServices
         If i2 > i1 OrElse i1 = -1 Then
             Return "Untitled"
         Else
-            ' The length works out to i1 - i2 - 1.
-            Return url.Substring(i2 + 1, url.Length - (url.Length - i1) - i2 - 1)
+            Return url.Substring(i2 + 1, i1 - i2 - 1)
         End If
     End Function
     Private Shared Function mGetExt(ByVal url As String) As String

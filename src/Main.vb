@@ -211,7 +211,7 @@ Public Class Main
     End Select
     If oFileDateToCheck > mdToDate OrElse oFileDateToCheck < mdFromDate Then Return False
 
-    'Does the file contaisn what you're looking for?
+    'Does the file contain what you're looking for?
     If msContains <> "" Then
       Dim bIsMatch As Boolean = False
       Dim oFileStream As FileStream = File.OpenRead(filename)
@@ -309,7 +309,7 @@ Public Class Main
           Catch
           End Try
           File.Delete(oInfo.FullFilename)
-          oToGo.Add(CType(lstFiles.Items(i), mListItem))
+          oToGo.Add(oInfo)
         Catch ex As System.Exception
           ' Cancel stops at this file. Files already deleted are still removed from the list.
           If MsgBox("Unable to delete the file " & CType(lstFiles.Items(i), mListItem).FullFilename & " perhaps it is locked.  If you want to delete this file you may need to restart your device and try again. (" & ex.Message & ")", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit For
@@ -432,7 +432,7 @@ Public Class Main
 
   Private Sub mnuAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
 
-    MsgBox(SoftwareMaintenance.DoGetVersionTitle() & vbNewLine & "By Sam Example" & vbNewLine & "Dedicated to XYZ 2006" & vbNewLine & "http:/" & "/www.author.example", MsgBoxStyle.Information, "About")
+    MsgBox(SoftwareMaintenance.DoGetVersionTitle() & vbNewLine & "By Sam Example" & vbNewLine & "Dedicated to XYZ 2006" & vbNewLine & "http://www.author.example", MsgBoxStyle.Information, "About")
   End Sub
 
 End Class
