@@ -308,10 +308,6 @@ Public NotInheritable Class BrowserServices
             myWebResponse = myWebRequest.GetResponse
             myStreamReader = New StreamReader(myWebResponse.GetResponseStream)
             htmlBody = myStreamReader.ReadToEnd
-            myStreamReader.Close()
-            myStreamReader = Nothing
-            myWebResponse.Close()
-            myWebResponse = Nothing
             myWebRequest = Nothing
         Catch ex As Exception
         Finally
